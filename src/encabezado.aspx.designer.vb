@@ -1,0 +1,5 @@
+Option Strict On
+Option Explicit On
+
+Partial Class encabezado
+End Class

@@ -1,0 +1,4 @@
+Partial Class encabezado
+    Inherits System.Web.UI.Page
+
+End Class

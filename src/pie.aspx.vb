@@ -1,0 +1,4 @@
+Partial Class pie
+    Inherits System.Web.UI.Page
+
+End Class

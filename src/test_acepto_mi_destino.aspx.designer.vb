@@ -1,0 +1,6 @@
+Option Strict On
+Option Explicit On
+
+
+Partial Class TEST_test_acepto_mi_destino
+End Class

@@ -1,0 +1,6 @@
+Option Strict On
+Option Explicit On
+
+
+Partial Class TEST_test_autoestima
+End Class

@@ -1,0 +1,4 @@
+Partial Class TEST_test_coodependencia
+    Inherits System.Web.UI.Page
+
+End Class
