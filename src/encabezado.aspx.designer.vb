@@ -1,5 +1,5 @@
 Option Strict On
 Option Explicit On
 
-Partial Class encabezado
+Partial Public Class encabezado
 End Class

@@ -1,5 +1,5 @@
 Option Strict On
 Option Explicit On
 
-Partial Class pie
+Partial Public Class pie
 End Class

@@ -2,5 +2,5 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class TEST_test_acepto_mi_destino
+Partial Public Class TEST_test_acepto_mi_destino
 End Class

@@ -2,5 +2,5 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class TEST_test_agorafobia
+Partial Public Class TEST_test_agorafobia
 End Class

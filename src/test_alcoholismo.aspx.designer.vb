@@ -2,5 +2,5 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class TEST_test_alcoholismo
+Partial Public Class TEST_test_alcoholismo
 End Class

@@ -2,5 +2,5 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class TEST_test_anorgasmia
+Partial Public Class TEST_test_anorgasmia
 End Class

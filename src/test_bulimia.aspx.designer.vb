@@ -2,5 +2,5 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class TEST_test_bulimia
+Partial Public Class TEST_test_bulimia
 End Class

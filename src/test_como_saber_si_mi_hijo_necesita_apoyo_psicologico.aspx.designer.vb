@@ -1,5 +1,5 @@
 Option Strict On
 Option Explicit On
 
-Partial Class TEST_test_como_saber_si_mi_hijo_necesita_apoyo_psicologico
+Partial Public Class TEST_test_como_saber_si_mi_hijo_necesita_apoyo_psicologico
 End Class

@@ -2,5 +2,5 @@ Option Strict On
 Option Explicit On
 
 
-Partial Class TEST_test_depresion
+Partial Public Class TEST_test_depresion
 End Class
