@@ -1,0 +1,15 @@
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="test_autoestima.aspx.vb" Inherits="testProduccion.TEST_test_autoestima" %>
+<html>
+<head><meta charset="utf-8" /><title>Test de autoestima</title></head>
+<body>
+<% Server.Execute("encabezado.aspx") %>
+<form name="form1" id="form1" method="post">
+<%= ElementosWeb.GeneraCuestionario2Opciones("test_autoestima", 17, "encabezado", "pregunta") %>
+<%= ElementosWeb.GeneraTablaDatosUsuario("Test de autoestima") %>
+<p>Comentarios:<br /><textarea name="txt_message" rows="5" cols="60"></textarea></p>
+<input type="button" id="cmd_envia" value="Enviar" onclick="validaForm(this.form)" />
+<div id="generated"></div>
+</form>
+<% Server.Execute("pie.aspx") %>
+</body>
+</html>
