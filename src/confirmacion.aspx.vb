@@ -4,6 +4,24 @@ Imports System.Web.Mail
 Partial Class confirmacion
     Inherits System.Web.UI.Page
 
+    Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim numcuestionario As Short = CShort(Request("numcuestionario"))
+        Dim mensaje As String
+        If numcuestionario >= 35 And numcuestionario <= 37 Then
+            mensaje = Utilerias.ObtenMensajeDeEvaluacion_EHL(numcuestionario, Request("evaluacion"))
+        Else
+            mensaje = Utilerias.ObtenMensajeDeEvaluacion(numcuestionario, Request("evaluacion"))
+        End If
+        Try
+            EnviaCorreo(mensaje)
+            Literal1.InnerHtml = mensaje
+        Catch ex As Exception
+            Dim log As New Logger(GetType(confirmacion).Name)
+            log.errors(ex.Message)
+            Literal1.InnerText = ex.Message
+        End Try
+    End Sub
+
     Sub EnviaCorreo(ByRef mensaje As String)
         Dim correo As New Correo
         With correo
