@@ -3,33 +3,42 @@ Imports System.IO
 
 
 ''' <summary>
-''' Writes one line per call to a log file named from the construction date and placed under the
+''' Writes one line per call to a log file named from the date of the write and placed under the
 ''' logPath app setting.
 ''' </summary>
 Public Class Logger
-    Private sLogFormat As String
-    Private sErrorTime As String
+    Private sNameClass As String
     Private sPathName As String
     Public Sub New(ByVal strNameClass As String)
-        Dim sYear As String
-        Dim sMonth As String
-        Dim sDay As String
         Try
             sPathName = ConfigurationManager.AppSettings("logPath")
-            ' The prefix is fixed at construction, so every line from one instance carries that
-            ' moment's timestamp, not the time of the write.
-            sLogFormat = DateTime.Now.ToShortDateString().ToString() + " " + DateTime.Now.ToLongTimeString().ToString() + " [" + strNameClass + "] "
-            sDay = DateTime.Now.Day.ToString()
-            sMonth = DateTime.Now.Month.ToString()
-            sYear = DateTime.Now.Year.ToString()
-            ' Joined without padding or separators; the file name stays fixed for the instance's
-            ' lifetime, even past midnight.
-            sErrorTime = sDay + sMonth + sYear
+            sNameClass = strNameClass
         Catch ex As Exception
             Throw New Exception("Error al Iniciailizar Logger")
         End Try
 
     End Sub
+
+    ' Read at each write, so every line carries the time it is written.
+    Private ReadOnly Property sLogFormat() As String
+        Get
+            Return DateTime.Now.ToShortDateString().ToString() + " " + DateTime.Now.ToLongTimeString().ToString() + " [" + sNameClass + "] "
+        End Get
+    End Property
+
+    Private ReadOnly Property sErrorTime() As String
+        Get
+            Dim sYear As String
+            Dim sMonth As String
+            Dim sDay As String
+            sDay = DateTime.Now.Day.ToString()
+            sMonth = DateTime.Now.Month.ToString()
+            sYear = DateTime.Now.Year.ToString()
+            ' Joined without padding or separators; read at each write, so a line written past
+            ' midnight goes to that day's file.
+            Return sDay + sMonth + sYear
+        End Get
+    End Property
 
 
     Public Sub ErrorLog(ByVal sErrMsg As String)

@@ -67,4 +67,18 @@ Public Class ConfirmacionTests
         Assert.Contains(lineas.Skip(i + 1), Function(l) l.EndsWith("[confirmacion] [ERROR] ==>" & errorMostrado))
     End Sub
 
+    <Fact>
+    Public Sub UnLoggerGuardadoFechaCadaLineaAlEscribirla()
+        Dim carpeta As String = ConfigurationManager.AppSettings("logPath")
+        Directory.CreateDirectory(carpeta)
+        Dim log As New Logger(NameOf(ConfirmacionTests))
+        Threading.Thread.Sleep(1100)
+        Dim ahora As Date = Now
+        Dim antes As Date = ahora.AddTicks(-(ahora.Ticks Mod TimeSpan.TicksPerSecond))
+        Dim marca As String = Guid.NewGuid().ToString("N")
+        log.errors(marca)
+        Dim linea As String = File.ReadAllLines(carpeta & Now.Day & Now.Month & Now.Year & ".log").Last(Function(l) l.EndsWith(marca))
+        Assert.True(Date.Parse(linea.Substring(0, linea.IndexOf(" ["))) >= antes, linea)
+    End Sub
+
 End Class
