@@ -24,6 +24,9 @@ Partial Class confirmacion
 
     Sub EnviaCorreo(ByRef mensaje As String)
         Dim correo As New Correo
+        ' An age that is empty or not a short is mailed as 0 rather than losing the mail.
+        Dim edad As Short
+        Short.TryParse(Request("txt_edad").ToString.Trim, edad)
         With correo
             .Remitente = Request("txt_nombre").ToString.Trim & " <" & Request("txt_from").ToString.Trim & "> "
             .Destinatario = ConfigurationManager.AppSettings("EMAILDESTINATARIO_VELMETRA")
@@ -33,7 +36,7 @@ Partial Class confirmacion
             End Try
             .bodyHTML = True
             .Asunto = Request("subject").ToString.Trim
-            .Mensaje = Utilerias.GeneraBodyMail(Server.HtmlEncode(.Asunto), Server.HtmlEncode(Request("txt_nombre").ToString.Trim), Server.HtmlEncode(Request("txt_from").ToString.Trim), CShort(Request("txt_edad").ToString.Trim), Server.HtmlEncode(Request("sexo").ToString.Trim) _
+            .Mensaje = Utilerias.GeneraBodyMail(Server.HtmlEncode(.Asunto), Server.HtmlEncode(Request("txt_nombre").ToString.Trim), Server.HtmlEncode(Request("txt_from").ToString.Trim), edad, Server.HtmlEncode(Request("sexo").ToString.Trim) _
                                       , Server.HtmlEncode(Request("txt_telefono").ToString.Trim), mensaje, Server.HtmlEncode(Request("txt_message").ToString.Trim), ConfigurationManager.AppSettings("STYLE_TABLAS_ENCABEZADO") _
                                       , ConfigurationManager.AppSettings("STYLE_TABLAS_CONTENIDO"))
             .envia()

@@ -7,9 +7,9 @@ Imports Xunit
 Public Class ConfirmacionTests
 
     ' Posts what a questionnaire page posts and returns the text that confirmacion.aspx shows.
-    Private Shared Function Envia(ByVal nombre As String, ByVal correo As String, ByVal num As String, ByVal evaluacion As String) As String
+    Private Shared Function Envia(ByVal nombre As String, ByVal correo As String, ByVal num As String, ByVal evaluacion As String, Optional ByVal edad As String = "34") As String
         Dim campos As New Dictionary(Of String, String) From {
-            {"txt_nombre", nombre}, {"txt_from", correo}, {"txt_edad", "34"}, {"sexo", "Femenino"},
+            {"txt_nombre", nombre}, {"txt_from", correo}, {"txt_edad", edad}, {"sexo", "Femenino"},
             {"txt_telefono", "5551234"}, {"txt_message", "Duermo mal desde hace meses"},
             {"subject", "Test de depresion"}, {"numcuestionario", num}, {"evaluacion", evaluacion}}
         Dim html As String = Lee(Cliente.PostAsync("confirmacion.aspx", New FormUrlEncodedContent(campos)).Result)
@@ -41,6 +41,13 @@ Public Class ConfirmacionTests
         Next
         Assert.Contains("Subject: Test de depresion", mail)
         Assert.Contains(mensaje, mail)
+    End Sub
+
+    <Fact>
+    Public Sub SinEdadTambienSeEnvia()
+        Dim nombre As String = "Visitante " & Guid.NewGuid().ToString("N")
+        Assert.Equal(ConfigurationManager.AppSettings("msj_depresion_2"), Envia(nombre, "visitante@example.com", "16", "6", ""))
+        Assert.NotNull(Correo(nombre))
     End Sub
 
     <Fact>
