@@ -78,12 +78,15 @@ Public Class Correo
         End With
 
         Try
-            Dim servidor As New System.Net.Mail.SmtpClient
-            servidor.Host = ConfigurationManager.AppSettings("STMPSERVER")
-            servidor.Credentials = New System.Net.NetworkCredential(ConfigurationManager.AppSettings("STMPUSR"), ConfigurationManager.AppSettings("STMPUSRPASS"))
-            servidor.Send(mensaje)
+            Using servidor As New System.Net.Mail.SmtpClient
+                servidor.Host = ConfigurationManager.AppSettings("STMPSERVER")
+                servidor.Credentials = New System.Net.NetworkCredential(ConfigurationManager.AppSettings("STMPUSR"), ConfigurationManager.AppSettings("STMPUSRPASS"))
+                servidor.Send(mensaje)
+            End Using
         Catch ex As Exception
             Throw New Exception("ERROR EN EL ENVIO :" & vbCrLf & ex.Message & vbCrLf & "CAUSA: " & ex.GetBaseException.Message)
+        Finally
+            mensaje.Dispose()
         End Try
     End Sub
 
