@@ -26,7 +26,6 @@ Public Class Utilerias
                 ' never run.
                 strMensaje = ConfigurationManager.AppSettings("msj_ataques_de_panico_3")
 
-                Dim bandera As Boolean = False
                 Dim arrResp() As String = calificacion.Split("_"c)
                 ' Items are compared as exact strings, so "015" or " 15" never match.
                 If arrResp(0).StartsWith("111") = True Then
@@ -60,7 +59,6 @@ Public Class Utilerias
                 ' matches. Example: "11_13", where 13 appears with none of 14 to 17.
                 strMensaje = ConfigurationManager.AppSettings("msj_estres_postraumatico_3")
 
-                Dim bandera As Boolean = False
                 Dim arrResp() As String = calificacion.Split("_"c)
                 If arrResp(0).StartsWith("11") = True Then
                     'si la primer respuesta es "A" o dos letras "A"
@@ -105,7 +103,6 @@ Public Class Utilerias
                 ' branch.
                 strMensaje = ConfigurationManager.AppSettings("msj_ansiedad_por_separacion_en_menores_4")
 
-                Dim bandera16Existe As Boolean = False
                 Dim arrResp() As String = calificacion.Split("_"c)
                 Dim bandera9 As Boolean = False
                 Dim bandera10 As Boolean = False
