@@ -67,16 +67,13 @@ Public Class PreguntaDAO
             m_nodelist = doc.SelectNodes("/preguntas/pregunta")
             preguntas = New Collection
             For Each m_node In m_nodelist
-                pregunta = Nothing
                 pregunta = New Pregunta()
                 With pregunta
                     .Texto = m_node.SelectSingleNode("texto").InnerText
                     Dim m_nodelistRespuestas As XmlNodeList = m_node.SelectNodes("respuesta")
-                    Dim respuestas As Collection = Nothing
-                    respuestas = New Collection()
-                    Dim respuesta As Respuesta = Nothing
+                    Dim respuestas As New Collection()
+                    Dim respuesta As Respuesta
                     For Each nodoRespuesta As XmlNode In m_nodelistRespuestas
-                        respuesta = Nothing
                         respuesta = New Respuesta()
                         respuesta.Texto = nodoRespuesta.SelectSingleNode("texto").InnerText
                         ' Kept as raw text; any scoring must convert it.
@@ -108,16 +105,13 @@ Public Class PreguntaDAO
             m_nodelist = doc.SelectNodes("/preguntas/pregunta")
             preguntas = New Collection
             For Each m_node In m_nodelist
-                pregunta = Nothing
                 pregunta = New Pregunta()
                 With pregunta
                     .Texto = m_node.SelectSingleNode("texto").InnerText
                     Dim m_nodelistRespuestas As XmlNodeList = m_node.SelectNodes("respuesta")
-                    Dim respuestas As Collection = Nothing
-                    respuestas = New Collection()
-                    Dim respuesta As Respuesta = Nothing
+                    Dim respuestas As New Collection()
+                    Dim respuesta As Respuesta
                     For Each nodoRespuesta As XmlNode In m_nodelistRespuestas
-                        respuesta = Nothing
                         respuesta = New Respuesta()
                         respuesta.Texto = nodoRespuesta.SelectSingleNode("texto").InnerText
                         respuesta.Valor = nodoRespuesta.SelectSingleNode("valor").InnerText
