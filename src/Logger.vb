@@ -22,21 +22,15 @@ Public Class Logger
     ' Read at each write, so every line carries the time it is written.
     Private ReadOnly Property sLogFormat() As String
         Get
-            Return DateTime.Now.ToShortDateString().ToString() + " " + DateTime.Now.ToLongTimeString().ToString() + " [" + sNameClass + "] "
+            Return DateTime.Now.ToShortDateString() + " " + DateTime.Now.ToLongTimeString() + " [" + sNameClass + "] "
         End Get
     End Property
 
     Private ReadOnly Property sErrorTime() As String
         Get
-            Dim sYear As String
-            Dim sMonth As String
-            Dim sDay As String
-            sDay = DateTime.Now.Day.ToString()
-            sMonth = DateTime.Now.Month.ToString()
-            sYear = DateTime.Now.Year.ToString()
             ' Joined without padding or separators; read at each write, so a line written past
             ' midnight goes to that day's file.
-            Return sDay + sMonth + sYear
+            Return DateTime.Now.Day.ToString() + DateTime.Now.Month.ToString() + DateTime.Now.Year.ToString()
         End Get
     End Property
 
