@@ -26,18 +26,18 @@ Partial Class confirmacion
         Dim correo As New Correo
         ' An age that is empty or not a short is mailed as 0 rather than losing the mail.
         Dim edad As Short
-        Short.TryParse(Request("txt_edad").ToString.Trim, edad)
+        Short.TryParse(Request("txt_edad").Trim, edad)
         With correo
-            .Remitente = Request("txt_nombre").ToString.Trim & " <" & Request("txt_from").ToString.Trim & "> "
+            .Remitente = Request("txt_nombre").Trim & " <" & Request("txt_from").Trim & "> "
             .Destinatario = ConfigurationManager.AppSettings("EMAILDESTINATARIO_VELMETRA")
             Try
                 .CC = ConfigurationManager.AppSettings("CC").Trim.Split(","c)
             Catch ex As Exception
             End Try
             .bodyHTML = True
-            .Asunto = Request("subject").ToString.Trim
-            .Mensaje = Utilerias.GeneraBodyMail(Server.HtmlEncode(.Asunto), Server.HtmlEncode(Request("txt_nombre").ToString.Trim), Server.HtmlEncode(Request("txt_from").ToString.Trim), edad, Server.HtmlEncode(Request("sexo").ToString.Trim) _
-                                      , Server.HtmlEncode(Request("txt_telefono").ToString.Trim), mensaje, Server.HtmlEncode(Request("txt_message").ToString.Trim), ConfigurationManager.AppSettings("STYLE_TABLAS_ENCABEZADO") _
+            .Asunto = Request("subject").Trim
+            .Mensaje = Utilerias.GeneraBodyMail(Server.HtmlEncode(.Asunto), Server.HtmlEncode(Request("txt_nombre").Trim), Server.HtmlEncode(Request("txt_from").Trim), edad, Server.HtmlEncode(Request("sexo").Trim) _
+                                      , Server.HtmlEncode(Request("txt_telefono").Trim), mensaje, Server.HtmlEncode(Request("txt_message").Trim), ConfigurationManager.AppSettings("STYLE_TABLAS_ENCABEZADO") _
                                       , ConfigurationManager.AppSettings("STYLE_TABLAS_CONTENIDO"))
             .envia()
         End With
