@@ -1,5 +1,4 @@
 Imports System.Configuration
-Imports System.Web.Mail
 
 Public Class Correo
 #Region "atributos"

@@ -1,5 +1,4 @@
 Imports System.Configuration
-Imports System.Web.Mail
 
 Partial Class confirmacion
     Inherits System.Web.UI.Page
